@@ -40,11 +40,12 @@ Public Class SimpleTimer
                 MinLeft = MinLeft - 1
                 SecLeft = SecLeft + 60
             End If
-            If MinLeft <= 0 And SecLeft <= 0 Then
+            If MinLeft < 0 Or (MinLeft <= 0 And SecLeft <= 0) Then
                 ' The timer stays off while the modal box is open so ticks cannot run again inside
                 ' it.
                 Timer1.Enabled = False
                 MsgBox("Time's Up!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
+                MinLeft = 0
                 SecLeft = 0
                 TimerText.Text = MinLeft.ToString & " : " & SecLeft.ToString
                 TimerText.Text = TimerText.Text.Replace(".0", "")

@@ -55,6 +55,13 @@ Public Class SimpleTimerTests
     End Sub
 
     <Fact>
+    Public Sub TimesUpOnATickThatPassesZeroWithNoNegativeMinute()
+        Dim t = Started(0, 0)
+        Assert.Equal("0 : 01", Tick(t, 1))
+        Assert.Equal({"Time's Up! (held)"}, Boxes)
+    End Sub
+
+    <Fact>
     Public Sub WarnsOnceAtFiveMinutesAndThirtySecondsLeft()
         Dim t = Started(5, 0, warnings:=True)
         Tick(t, 1)
