@@ -78,6 +78,7 @@ Public Class SimpleTimerTests
     Public Sub NoCountdownWarningsWhenOffOrStartedUnderFiveMinutes()
         Dim off = Started(5, 0)
         Tick(off, 1)
+        Assert.Empty(Boxes)
         Tick(off, 269)
         Assert.Empty(Boxes)
         Tick(Started(4, 59, warnings:=True), 1)
