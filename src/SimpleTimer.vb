@@ -45,6 +45,11 @@ Public Class SimpleTimer
                 ' it.
                 Timer1.Enabled = False
                 MsgBox("Time's Up!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
+                ' This tick's seconds went to the countdown; the seconds past zero carry over to the
+                ' next tick, so overtime counts from zero.
+                TimeStarted = TimeStarted.AddSeconds(MinLeft * 60 + SecLeft)
+                LMins = 0
+                LSecs = 0
                 MinLeft = 0
                 SecLeft = 0
                 TimerText.Text = MinLeft.ToString & " : " & SecLeft.ToString

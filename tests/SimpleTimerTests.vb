@@ -51,13 +51,13 @@ Public Class SimpleTimerTests
         Assert.Equal({"Time's Up! (held)"}, Boxes)
         Assert.True(Timer1(t).Enabled)
         Assert.Equal(Color.Red, t.BackColor)
-        Assert.Equal("0 : 04", Tick(t, 3))
+        Assert.Equal("0 : 03", Tick(t, 3))
     End Sub
 
     <Fact>
     Public Sub TimesUpOnATickThatPassesZeroWithNoNegativeMinute()
         Dim t = Started(0, 0)
-        Assert.Equal("0 : 01", Tick(t, 1))
+        Assert.Equal("0 : 00", Tick(t, 1))
         Assert.Equal({"Time's Up! (held)"}, Boxes)
     End Sub
 
@@ -89,7 +89,7 @@ Public Class SimpleTimerTests
     Public Sub OvertimeWarnsOnceAtFiveAndTenMinutesWithWarningsOff()
         Dim t = Started(0, 1)
         Tick(t, 1)
-        Tick(t, 299)
+        Tick(t, 300)
         Assert.Equal({"5 Minutes Overtime!!!"}, Boxes)
         Tick(t, 1)
         Assert.Empty(Boxes)
