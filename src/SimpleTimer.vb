@@ -63,13 +63,17 @@ Public Class SimpleTimer
             If MinLeft <= 4 And MinStarted >= 5 And bDidDoFiveMBox = False Then
                 bDidDoFiveMBox = True
                 If ShowWarnings = True Then
+                    Timer1.Enabled = False
                     MsgBox("5 Minutes Left!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
+                    Timer1.Enabled = True
                 End If
             End If
             If MinLeft <= 0 And SecLeft <= 30 And DidDoTrhMbox = False Then
                 DidDoTrhMbox = True
                 If ShowWarnings = True Then
+                    Timer1.Enabled = False
                     MsgBox("30 Seconds Left!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
+                    Timer1.Enabled = True
                 End If
             End If
 

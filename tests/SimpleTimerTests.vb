@@ -65,11 +65,11 @@ Public Class SimpleTimerTests
     Public Sub WarnsOnceAtFiveMinutesAndThirtySecondsLeft()
         Dim t = Started(5, 0, warnings:=True)
         Tick(t, 1)
-        Assert.Equal({"5 Minutes Left!"}, Boxes)
+        Assert.Equal({"5 Minutes Left! (held)"}, Boxes)
         Tick(t, 1)
         Assert.Empty(Boxes)
         Assert.Equal("0 : 30", Tick(t, 268))
-        Assert.Equal({"30 Seconds Left!"}, Boxes)
+        Assert.Equal({"30 Seconds Left! (held)"}, Boxes)
         Tick(t, 1)
         Assert.Empty(Boxes)
     End Sub
