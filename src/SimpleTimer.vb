@@ -5,10 +5,10 @@ Public Class SimpleTimer
     Public ShowWarnings As Boolean
     Public Const SimpleTimerVer As String = "1.2"
     Private iPause As Integer
-    Private bDidDoFiveMBox As Boolean
+    Private DidDoFiveLeftMbox As Boolean
     Private DidDoTenMbox As Boolean
     Private DidDoFiveMbox As Boolean
-    Private DidDoTrhMbox As Boolean
+    Private DidDoThirtyLeftMbox As Boolean
     Private MinStarted As Integer
     Private TimeStarted As Date
     Private oneLoad As Boolean
@@ -60,16 +60,16 @@ Public Class SimpleTimer
 
             ' This warning only appears when the session started with at least five minutes. Each
             ' warning flag is set once and never cleared here.
-            If MinLeft <= 4 And MinStarted >= 5 And bDidDoFiveMBox = False Then
-                bDidDoFiveMBox = True
+            If MinLeft <= 4 And MinStarted >= 5 And DidDoFiveLeftMbox = False Then
+                DidDoFiveLeftMbox = True
                 If ShowWarnings = True Then
                     Timer1.Enabled = False
                     MsgBox("5 Minutes Left!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
                     Timer1.Enabled = True
                 End If
             End If
-            If MinLeft <= 0 And SecLeft <= 30 And DidDoTrhMbox = False Then
-                DidDoTrhMbox = True
+            If MinLeft <= 0 And SecLeft <= 30 And DidDoThirtyLeftMbox = False Then
+                DidDoThirtyLeftMbox = True
                 If ShowWarnings = True Then
                     Timer1.Enabled = False
                     MsgBox("30 Seconds Left!", MsgBoxStyle.SystemModal + MsgBoxStyle.Information, "Timer")
