@@ -15,10 +15,9 @@ Public Class SimpleTimer
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
         Dim LMins As Integer
-        Dim DNow As DateTime = Now
         ' Elapsed whole seconds since the last tick. For example, 125 seconds becomes 2 minutes
         ' and 5 seconds in the loop below.
-        Dim LSecs As Integer = DateDiff(DateInterval.Second, TimeStarted, DNow)
+        Dim LSecs As Integer = DateDiff(DateInterval.Second, TimeStarted, Now)
 
         While LSecs >= 60
             LMins = LMins + 1
